@@ -121,7 +121,7 @@ Public Class SSUtils
             assemName = assem.GetName()
             Dim sPath As String
 
-            sPath = Mid(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase), 7)    ' remove URI format
+            sPath = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath)    ' remove URI format
 
             sAppFileName = sPath & IO.Path.DirectorySeparatorChar & _
                             assemName.Name & _
@@ -457,7 +457,7 @@ Public Class SSUtils
             startparm.Verb = sVerb
             startparm.Arguments = sCLP
             startparm.WindowStyle = winStyle
-            startparm.FileName = """" & sFilename & """"
+            startparm.FileName = sFilename
             startparm.UseShellExecute = bUseShellExe
             System.Diagnostics.Process.Start(startparm)
         Catch ex As Exception
@@ -904,4 +904,25 @@ Public Class SSUtils
 
         GetFolderPath = sPath.ToString.Trim
     End Function
+
+    ''' <summary>
+    ''' Makes the shortcut [sName].lnk in the Startup folder through the shell's WScript.Shell
+    ''' object. Errors are raised to the caller.
+    ''' </summary>
+    Public Shared Sub CreateShortCutOnStartup(ByVal bCurrentUser As Boolean, ByVal sName As String, ByVal sComment As String, _
+            ByVal sTargetPath As String, ByVal sWorkingDirectory As String, ByVal sIconLocation As String, _
+            ByVal sHotkey As String, ByVal iWindowStyle As Integer, ByVal sArguments As String)
+        Dim oShell As Object = CreateObject("WScript.Shell")
+        Dim sFolder As String = oShell.SpecialFolders(CStr(IIf(bCurrentUser, "Startup", "AllUsersStartup")))
+        Dim oLink As Object = oShell.CreateShortcut(sFolder & IO.Path.DirectorySeparatorChar & sName & ".lnk")
+
+        oLink.TargetPath = sTargetPath
+        oLink.Arguments = sArguments
+        oLink.Description = sComment
+        oLink.WorkingDirectory = sWorkingDirectory
+        oLink.IconLocation = sIconLocation
+        oLink.WindowStyle = iWindowStyle
+        If sHotkey <> "" Then oLink.Hotkey = sHotkey
+        oLink.Save()
+    End Sub
 End Class
