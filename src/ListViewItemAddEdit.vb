@@ -83,7 +83,7 @@ Public Class ListViewItemAddEdit
 
             If SSUtilsForms.OpenFile(ofdSource, Path, Filename, "*.*", "All Files (*.*)|*.*", ERR_FILE_SELECT, "", True) = Windows.Forms.DialogResult.OK Then
 
-                Dim ExtName As String = IO.Path.GetExtension(Filename)
+                Dim ExtName As String = IO.Path.GetExtension(Filename).ToLower()
 
                 txtFilename.Text = Filename
                 If ExtName = ".exe" Or ExtName = ".bat" Then

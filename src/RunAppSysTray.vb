@@ -484,8 +484,8 @@ Partial Public Class RunAppSysTray
                     ' Minimize to System Tray
                     Me.Hide()
                     ntfSystemInfo.Visible = True
-                    '** It is Ok to save at this point.
-                    IniSettingsSave()
+                    '** It is Ok to save at this point, unless the user answered No above.
+                    If Not Dirty Then IniSettingsSave()
 
                 Case mnuAbout.Name
                     AboutBox.StartPosition = FormStartPosition.CenterScreen

@@ -29,8 +29,8 @@ Public Class SSUtils
     ' SHGetFolderPath(OUT LPTSTR pszPath)
     ' HWND hwndOwner, int csidl, HANDLE hToken, DWORD dwFlags = SHGFP_TYPE_CURRENT
     Public Declare Function SHGetFolderPath Lib "shfolder.dll" Alias "SHGetFolderPathA" _
-                        (ByVal hwndOwner As Long, ByVal nFolder As Long, ByVal hToken As Long, _
-                            ByVal dwReserved As Long, ByVal lpszPath As String) As Long
+                        (ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByVal hToken As IntPtr, _
+                            ByVal dwReserved As Integer, ByVal lpszPath As String) As Integer
 
     Public Shared Errors() As String = {"Success", "General error", "Null reference", _
         "Directory delete failed", "File delete failed", "Directory not found", "File already exists", _
@@ -301,7 +301,7 @@ Public Class SSUtils
 
         iL = aString.GetUpperBound(0) + 1
 
-        If iL < 0 Then
+        If iL < 1 Then
             sB &= "No strings selected!"
             MsgBox(sB)
             Exit Sub
@@ -346,8 +346,7 @@ Public Class SSUtils
         Dim di As New IO.DirectoryInfo(CStr(IIf(IO.Path.DirectorySeparatorChar = Right(sPath, 1), sPath, sPath & IO.Path.DirectorySeparatorChar)))
         Dim diSub As IO.DirectoryInfo
         Dim fi As IO.FileInfo
-        ' GetFiles below is outside any Try, so a missing folder raises to the caller after the
-        ' subfolder step has reported.
+        ' A missing folder is reported by the subfolder step, which then returns its status code.
         DeleteFolderContents = enumSSUtils.SUCCESS
 
         ' Delete the Directories
@@ -361,6 +360,7 @@ Public Class SSUtils
             DeleteFolderContents = enumSSUtils.EX_DIR_DELETE_FAILED
             ' retError is assigned here, and each failed file below is appended to it.
             retError = ShowErrorEx(ex, , bShowMsgBox)
+            If Not di.Exists Then Exit Function
         End Try
 
         ' and then the files
@@ -900,7 +900,7 @@ Public Class SSUtils
         If bUnverifiedPath Then lFlags = lFlags Or &H4000L
 
         ' The HRESULT is only written to the console. 0 (S_OK) means success.
-        Console.WriteLine(SHGetFolderPath(0, csidl, 0, SHGFP_TYPE, sPath))
+        Console.WriteLine(SHGetFolderPath(MyHandle, csidl Or lFlags, IntPtr.Zero, SHGFP_TYPE, sPath))
 
         GetFolderPath = sPath.ToString.Trim
     End Function

@@ -449,6 +449,12 @@ Public Class JobTests
             Click(frm, frm.btnMinToTray)
             Assert.False(frm.Visible)
             Assert.True(frm.ntfSystemInfo.Visible)
+            Assert.Equal("a b", IniRows(Path.Combine(AppDir, RAST_INI)))
+
+            frm.Show()
+            OnDialogs(Press("Yes"))
+            Click(frm, frm.btnMinToTray)
+            Assert.False(frm.Visible)
             Assert.Equal("b a", IniRows(Path.Combine(AppDir, RAST_INI)))
         End Using
     End Sub
