@@ -78,10 +78,8 @@ Partial Public Class RunAppSysTray
             ' prompts again.
             e.Cancel = False
         Else
-            ' OkCancel (1) Or AbortRetryIgnore (2) gives 3, the YesNoCancel button set.
             ' DefaultButton2 makes No, minimize to tray, the default.
-            Select Case MsgBox(MSG_EXIT, MsgBoxStyle.AbortRetryIgnore Or _
-                                MsgBoxStyle.OkCancel Or _
+            Select Case MsgBox(MSG_EXIT, MsgBoxStyle.YesNoCancel Or _
                                 MsgBoxStyle.DefaultButton2)
                 Case MsgBoxResult.Yes
                     ' Cnacel the close form.
@@ -107,8 +105,7 @@ Partial Public Class RunAppSysTray
         Dim bCancel As Boolean
         '** Do NOT cancel unless the user specifically says Cancel here.
         bCancel = (MsgBoxResult.Cancel = SaveOnDirty(MSG_SETTINGS_SAVE_EXIT, MsgBoxStyle.Question Or _
-                         MsgBoxStyle.OkCancel Or _
-                         MsgBoxStyle.AbortRetryIgnore))
+                         MsgBoxStyle.YesNoCancel))
         Return bCancel
     End Function
 
@@ -478,8 +475,7 @@ Partial Public Class RunAppSysTray
                 Case btnMinToTray.Name
                     ' Cancel the hide if the user selects Cancel on a Save DiaLog.
                     If MsgBoxResult.Cancel = SaveOnDirty(MSG_SETTINGS_SAVE_MIN_TO_TRAY, MsgBoxStyle.Question Or _
-                                MsgBoxStyle.OkCancel Or _
-                                MsgBoxStyle.AbortRetryIgnore) Then Exit Try
+                                MsgBoxStyle.YesNoCancel) Then Exit Try
 
                     ' Minimize to System Tray
                     Me.Hide()
@@ -567,7 +563,7 @@ Partial Public Class RunAppSysTray
     End Sub
 
     Private Function SaveOnDirty(sMsg As String, _
-                                 Optional nStyle As MsgBoxStyle = MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question) As MsgBoxResult
+                                 Optional nStyle As MsgBoxStyle = MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question) As MsgBoxResult
         ' With no unsaved changes the result stays Yes, so callers continue.
         Dim nRC As MsgBoxResult = MsgBoxResult.Yes
 

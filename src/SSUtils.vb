@@ -53,9 +53,7 @@ Public Class SSUtils
         End If
 
         If bShowMsgBox = True Then
-            ' OkOnly is 0, so the string concatenation gives e.g. "0" & "16" = "016". CInt reads
-            ' that as 16, so the passed style is used unchanged.
-            MsgBox(sMsgU, CType(CInt(CStr(CType(MsgBoxStyle.OkOnly, Integer)) + CStr(mbsMsgBoxStyle)), MsgBoxStyle))
+            MsgBox(sMsgU, MsgBoxStyle.OkOnly Or mbsMsgBoxStyle)
             ' Without a message box the text is always logged. With one, it is logged only when
             ' bWriteLogFile is set.
             If bWriteLogFile Then LogFileWrite(sMsgU, , True, True, True)
@@ -97,8 +95,7 @@ Public Class SSUtils
             sMsgU &= estack
             bLogFileWrite = True
         Finally
-            ' Same concatenation as in ShowError: "0" & "48" gives 48, Exclamation.
-            If bShowMsgBox Then MsgBox(sMsgU, CType(CInt(CStr(CType(MsgBoxStyle.OkOnly, Integer)) + CStr(MsgBoxStyle.Exclamation)), MsgBoxStyle))
+            If bShowMsgBox Then MsgBox(sMsgU, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation)
             ' Logs whenever no message box is shown, so the text always goes to at least one of
             ' the two.
             If (bShowMsgBox = False) Or bLogFileWrite Then LogFileWrite(sMsgU, , True, True, True)
