@@ -12,7 +12,7 @@ Partial Public Class RunAppSysTray
     Private iBaseMenuCnt As Int32 = 0
     Private IniFilename As String = ""
     Dim Dirty As Boolean = False
-    Private InDebugMode As Object = False
+    Private InDebugMode As Boolean = False
 
     Private Const MSG_SETTINGS_SAVE_OPEN As String = "The current settings have changed. Do you want to save them before opening the new INI file? [Cancel] to return to the current settings."
     Private Const MSG_SETTINGS_SAVE_EXIT As String = "The current settings have changed. Do you want to save them before exiting? [Cancel] to return to the current settings."
@@ -34,8 +34,8 @@ Partial Public Class RunAppSysTray
     ''' <summary>
     ''' Shared, and set by both WndProc and SessionEnding.
     ''' </summary>
-    Private Shared WindowsShuttingDown As Object = False
-    Private Shared WM_QUERYENDSESSION As Int32 = &H11
+    Private Shared WindowsShuttingDown As Boolean = False
+    Private Const WM_QUERYENDSESSION As Int32 = &H11
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         ' WM_QUERYENDSESSION (&H11) is sent when Windows asks whether the session may end. The
