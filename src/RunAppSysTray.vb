@@ -184,10 +184,9 @@ Partial Public Class RunAppSysTray
     End Sub
 
     Private Sub LaunchItem(nIdx As Int32)
-        Dim rast_type, rast_desc, rast_fname, rast_params As String
+        Dim rast_type, rast_fname, rast_params As String
 
         rast_type = lvApp.Items.Item(nIdx).SubItems(0).Text
-        rast_desc = lvApp.Items(nIdx).SubItems(1).Text
         rast_fname = lvApp.Items(nIdx).SubItems(2).Text
         rast_params = lvApp.Items(nIdx).SubItems(3).Text
 
@@ -237,7 +236,6 @@ Partial Public Class RunAppSysTray
 
         Catch ex As Exception
             ShowErrorEx(ex, "Error in frmRunAppSysTray_Load()]", True, True, False)
-            ex.ToString()
         End Try
     End Sub
 
@@ -355,12 +353,10 @@ Partial Public Class RunAppSysTray
         , mnuAbout.Click
         Dim addEdit As ListViewItemAddEdit
         Dim nIndex As Int32 = -1
-        Dim nCount As Int32 = 0
 
         Dim lvitem As ListViewItem
         Try
             addEdit = New ListViewItemAddEdit()
-            nCount = lvApp.Items.Count()
 
             ' The action is chosen by the sender's Name. A double-click on lvApp arrives with the
             ' name lvApp and is handled as Edit.

@@ -38,8 +38,6 @@ Public Class RunAppSysTrayIni
     Dim AppListItem As clsAppListItem
     Dim AppSections As ArrayList
     Dim sAppSection As String
-    Dim ii As Integer = 0
-    Dim nn As Integer = 0
 
     ' Clear the list
     AppList.Clear()

@@ -899,7 +899,7 @@ Public Class SSUtils
         ' The HRESULT is only written to the console. 0 (S_OK) means success.
         Console.WriteLine(SHGetFolderPath(MyHandle, csidl Or lFlags, IntPtr.Zero, SHGFP_TYPE, sPath))
 
-        GetFolderPath = sPath.ToString.Trim
+        GetFolderPath = sPath.Trim
     End Function
 
     ''' <summary>
